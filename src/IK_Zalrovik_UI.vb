@@ -73,7 +73,7 @@ Public Class IK_Zalrovik_ガイダンス
                 'list内容クリア
 
                 Me.Label3.Text = ""
-                For Each str In DataAll
+                For Each str As String In DataAll
                     Me.Label3.Text = Me.Label3.Text & str & vbCrLf
                 Next
                 Me.Label3.Text = Me.Label3.Text.Trim(vbCrLf.ToCharArray())
