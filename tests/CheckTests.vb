@@ -149,9 +149,11 @@ Public Class CheckTests
 
     <Fact>
     Public Sub GuidanceDataCompare_GivesAGuidanceRowAndMarkedRows()
-        Assert.Equal(vbTab & "(ガイダンス)" & New String(CChar(vbTab), 6) & "G1" & New String(CChar(vbTab), 4) & vbCrLf &
-                     New String(CChar(vbTab), 8) & "排水工" & vbTab & "0" & vbTab & "×" & vbCrLf &
-                     New String(CChar(vbTab), 8) & "土留工" & vbTab & "2" & vbTab & "〇" & vbCrLf,
-                     IK_Zalrovik_ViewModels.GuidanceDataCompare("A010=G1;A012=;C010=0[改行]A010=B1;A012=排水工;C010=0[改行]A010=B2;A012=土留工;C010=2"))
+        Using New UiDriver
+            Assert.Equal(vbTab & "(ガイダンス)" & New String(CChar(vbTab), 6) & "G1" & New String(CChar(vbTab), 4) & vbCrLf &
+                         New String(CChar(vbTab), 8) & "排水工" & vbTab & "0" & vbTab & "×" & vbCrLf &
+                         New String(CChar(vbTab), 8) & "土留工" & vbTab & "2" & vbTab & "〇" & vbCrLf,
+                         IK_Zalrovik_ViewModels.GuidanceDataCompare("A010=G1;A012=;C010=0[改行]A010=B1;A012=排水工;C010=0[改行]A010=B2;A012=土留工;C010=2"))
+        End Using
     End Sub
 End Class

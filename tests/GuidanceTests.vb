@@ -96,8 +96,8 @@ Public Class GuidanceTests
     <Fact>
     Public Sub strChange_A_Part_ReplacesTheField_OrLeavesTheTextWithAMessage()
         Dim frm As New IK_Zalrovik_ガイダンス
-        Assert.Equal("A010=足場工" & vbTab & "I010=0", frm.strChange_A_Part("A010=足場工" & vbTab & "I010=1", "I010", "0"))
         Using ui As New UiDriver
+            Assert.Equal("A010=足場工" & vbTab & "I010=0", frm.strChange_A_Part("A010=足場工" & vbTab & "I010=1", "I010", "0"))
             ui.Answer(DialogResult.OK)
             Assert.Equal("A010=足場工", frm.strChange_A_Part("A010=足場工", "C010", "5"))
             Assert.Equal({"この項目では使えません。"}, ui.Messages)

@@ -22,7 +22,9 @@ Public Class TaikeiTests
         Dim out As New StringWriter, saved As TextWriter = Console.Out
         Console.SetOut(out)
         Try
-            result = IK_Zalrovik_ViewModels.kaishi(path)
+            Using New UiDriver
+                result = IK_Zalrovik_ViewModels.kaishi(path)
+            End Using
         Finally
             Console.SetOut(saved)
         End Try
