@@ -110,7 +110,8 @@ Namespace FarPoint.Win.Spread
             For Each row As DataGridViewRow In Rows
                 row.Height = sheet.Cells.RowHeight
             Next
-            DefaultCellStyle.Font = New Font(Font.FontFamily, If(sheet.Cells.Font.Size > 0, sheet.Cells.Font.Size, Font.Size))
+            Dim size As Single = If(sheet.Cells.Font.Size > 0, sheet.Cells.Font.Size, Font.Size)
+            If DefaultCellStyle.Font Is Nothing OrElse DefaultCellStyle.Font.Size <> size Then DefaultCellStyle.Font = New Font(Font.FontFamily, size)
             If sheet.ActiveRow < RowCount AndAlso sheet.ActiveColumn < ColumnCount Then CurrentCell = Item(sheet.ActiveColumn, sheet.ActiveRow)
             Invalidate()
         End Sub
