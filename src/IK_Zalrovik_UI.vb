@@ -16,8 +16,8 @@ Public Class IK_Zalrovik_ガイダンス
 
     End Sub
     ''' <summary>
-    ''' Label3 holds one tab-separated line per list item, in list order. Any exception returns
-    ''' False with no message.
+    ''' Label3 holds one tab-separated line per list item, in list order. Any exception shows its
+    ''' message and returns False.
     ''' </summary>
     Private Function Guidance表示(ByVal str項目名 As String, intNumber As Integer) As Boolean
         Try
@@ -40,8 +40,8 @@ Public Class IK_Zalrovik_ガイダンス
             vRowcnt = -1
             For Each strData In Split(skData.PrmGet(DataAll(intNumber), "数量", vbTab), ",")
                 vRowcnt = vRowcnt + 1
-                ' CDbl throws on a blank or non-numeric entry, which returns False before the
-                ' editor opens.
+                ' CDbl throws on a blank or non-numeric entry, which shows the error and returns
+                ' False before the editor opens.
                 frm.FpSpread1.Sheets(0).Cells(vRowcnt, 1).Value = CDbl(strData.Trim)
             Next
 
@@ -98,9 +98,11 @@ Public Class IK_Zalrovik_ガイダンス
                 End If
             Else
             End If
+            frm.Dispose()
 
             Return True
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Return False
         End Try
     End Function
@@ -134,9 +136,9 @@ Public Class IK_Zalrovik_ガイダンス
             Dim str変更後 As String = ""
             For Each str項目 In Split(str元データ, vbTab)
 
-                ' Contains replaces every field holding str変更項目 anywhere. For example, 名称=A tab
+                ' Only the field whose key is str変更項目 is replaced. For example, 名称=A tab
                 ' 数量=1,0 with 数量 and 2,0 gives 名称=A tab 数量=2,0.
-                If str項目.Contains(str変更項目) = False Then
+                If str項目.StartsWith(str変更項目 & "=") = False Then
                     str変更後 = str変更後 & str項目 & vbTab
                 Else
 

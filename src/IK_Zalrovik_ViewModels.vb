@@ -52,6 +52,8 @@ Public Module IK_Zalrovik_ViewModels
             End If
         Catch ex As Exception
             Return False
+        Finally
+            frm大系読込.Dispose()
         End Try
 
     End Function
@@ -133,14 +135,16 @@ Public Module IK_Zalrovik_ViewModels
             ' One 42-pixel row per A item plus 4, so 3 items give 130.
             frm補助工法リスト.CheckedListBox1.Height = 42 * down + 4
             frm補助工法リスト.Icon = My.Resources.ico1019
+            Dim b_チェック As String = String.Join(",", frm補助工法リスト.CheckedListBox1.CheckedIndices.Cast(Of Integer))
             frm補助工法リスト.ShowDialog()
 
             If frm補助工法リスト.DialogResult <> DialogResult.OK Then
+                frm補助工法リスト.Dispose()
                 Return True
             End If
-            ' The write-back runs only when the label text changed. Check-box changes made while
-            ' the text stays the same are not applied.
-            If b_現時点 = frm補助工法リスト.Label3.Text Then
+            ' The write-back runs when the label text or a check box changed.
+            If b_現時点 = frm補助工法リスト.Label3.Text AndAlso b_チェック = String.Join(",", frm補助工法リスト.CheckedListBox1.CheckedIndices.Cast(Of Integer)) Then
+                frm補助工法リスト.Dispose()
                 Return True
             End If
 
@@ -185,6 +189,7 @@ Public Module IK_Zalrovik_ViewModels
                 End If
             Next
             dic設計書登録済みデータ = dic設計書登録済みデータAftr
+            frm補助工法リスト.Dispose()
 
             Return True
 
@@ -304,10 +309,11 @@ Public Module IK_Zalrovik_ViewModels
             frm出力する.str大系テキストパス = str大系テキストパス
             Call frm出力する.ShowDialog()
 
-            If IK_Zalrovik_積算結果のガイダンス情報チェック.DialogResult = DialogResult.OK Then
+            If frm出力する.DialogResult = DialogResult.OK Then
                 'チェックリスト作成データより、データを再構築する
 
             End If
+            frm出力する.Dispose()
 
 
             Return True
@@ -329,9 +335,8 @@ Public Module IK_Zalrovik_ViewModels
         Dim ret As String = ""
 
         Try
-            ' Records are split on the literal text [改行], and fields on ";". A C010 that CDbl
-            ' cannot read makes the whole call return "" after a message, dropping rows already
-            ' built.
+            ' Records are split on the literal text [改行], and fields on ";". A C010 that is not
+            ' a number counts as 0.
             Dim ar工法 As String() = Split(str設計書登録済みデータ, "[改行]")
             For Each s As String In ar工法
                 If Not String.IsNullOrWhiteSpace(s) Then
@@ -343,7 +348,7 @@ Public Module IK_Zalrovik_ViewModels
                     End If
                     b_name = skData.PrmGet(s.ToString, "A012", ";").Trim
                     b_unit = skData.PrmGet(s.ToString, "A013", ";").Trim
-                    b_link = CDbl(skData.PrmGet(s.ToString, "C010", ";").Trim)
+                    b_link = Val(skData.PrmGet(s.ToString, "C010", ";").Trim)
                     ' With no name, a (ガイダンス) row carries the code in column 7. Otherwise the
                     ' name, quantity and mark go in columns 8 to 10. Any nonzero C010, not only 1,
                     ' gets 〇.

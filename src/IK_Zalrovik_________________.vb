@@ -74,25 +74,26 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
 
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
 
     Private Sub Button_Excel出力_Click(sender As Object, e As EventArgs) Handles Button_Excel出力.Click
         Try
-            Dim str出力パス As String = Path.Combine(str大系テキストパス + "\比較チェック用設計書.txt")
-            ' The old file is deleted before SaveExcel writes to the same path.
+            Dim str出力パス As String = Path.Combine(str大系テキストパス + "\比較チェック用設計書.xlsx")
+            ' An earlier workbook is deleted before SaveExcel writes to the same path.
             If File.Exists(str出力パス) Then
                 File.Delete(str出力パス)
             Else
             End If
             FpSpread1.SaveExcel(str出力パス, CType(6, FarPoint.Excel.ExcelSaveFlags))
-                Dim Excel As New Process()
+                Using Excel As New Process()
                     ' With only a file name, Start opens the file in the program associated with
                     ' it.
                     Excel.StartInfo.FileName = str出力パス
                     Excel.Start()
+                End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -165,9 +166,12 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
                             Dim rowindex As Integer = -1
                             For index As Integer = 0 To FpSpread1.Sheets(0).RowCount - 1
                                 If Not String.IsNullOrWhiteSpace(FpSpread1.Sheets(0).Cells(index, 7).Text) Then  '補助工法が存在する明細の場合
-                                    ' If the row above has no detail name, it is copied first so
-                                    ' the auxiliary row keeps its heading row.
-                                    If String.IsNullOrWhiteSpace(FpSpread1.Sheets(0).Cells(index - 1, 8).Text) Then
+                                    ' If the row above has no detail name and was not copied
+                                    ' itself, it is copied first so the auxiliary row keeps its
+                                    ' heading row.
+                                    If index > 0 AndAlso String.IsNullOrWhiteSpace(FpSpread1.Sheets(0).Cells(index - 1, 8).Text) AndAlso
+                                        String.IsNullOrWhiteSpace(FpSpread1.Sheets(0).Cells(index - 1, 7).Text) AndAlso
+                                        String.IsNullOrWhiteSpace(FpSpread1.Sheets(0).Cells(index - 1, 10).Text) Then
                                         rowindex += 1
                                         For column As Integer = 0 To FpSpread1.Sheets(0).ColumnCount - 1
                                             .Cells(rowindex, column).Text = FpSpread1.Sheets(0).Cells(index - 1, column).Text
@@ -215,7 +219,8 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
                 End If
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
+            FpSpread1.Sheets.Count = 1
         End Try
     End Sub
 

@@ -37,12 +37,13 @@ Public Class IK_Zalrovik_Views_大系読込
 
             'ダイアログボックスのタイトル指定
             ofd.Title = "読み込むcsvファイルを選択してください。"
-
+            'ファイルパス名に対する処理
+            ofd.RestoreDirectory = True
 
             If ofd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                ' The check matches "csv" anywhere in the full path, folder names included. A miss
-                ' reopens the dialog recursively until a match or a cancel.
-                If Not (ofd.FileName.Contains("csv")) Then
+                ' The file name must end with "csv". A miss reopens the dialog recursively until a
+                ' match or a cancel.
+                If Not (ofd.FileName.EndsWith("csv")) Then
                     MessageBox.Show("ファイル名の最後が csv となっているファイルを選択してください")
                     TextBox1.Text = ofd.SafeFileName
                     ダイアログ表示_Open(strMode, str指定読込Path, str読込Path, strTitle)
@@ -52,8 +53,6 @@ Public Class IK_Zalrovik_Views_大系読込
                 End If
 
             End If
-            'ファイルパス名に対する処理
-            ofd.RestoreDirectory = True
 
             Return True
         Catch ex As Exception
@@ -230,11 +229,11 @@ Public Class IK_Zalrovik_Views_大系読込
                 End If
                 nowSeqNo = cntLayarSech(lyersNumOld)
 
-                If String.IsNullOrWhiteSpace(cols(12)) Then
+                If cols.Length <= 12 OrElse String.IsNullOrWhiteSpace(cols(12)) Then
                     If Not cols(8) = "1" Then                   'A008で計算数量となっていないのは多くファイルで異なる
-                        ' This reads the slot two levels up. At depth 2 that is the header marker,
-                        ' so rows under 補助工法 get clsTeian 0. It needs depth 2 or more.
-                        If maxLayerCnt(lyersNumOld - 2) = 20000 Then
+                        ' This reads the slot two levels up, or slot 0 at depths 0 and 1. At depths 1
+                        ' and 2 that is the header marker, so rows under 補助工法 get clsTeian 0.
+                        If maxLayerCnt(Math.Max(lyersNumOld - 2, 0)) = 20000 Then
                             clsTeian = 0
                         Else
                             clsTeian = 1
@@ -243,7 +242,7 @@ Public Class IK_Zalrovik_Views_大系読込
                         hyoujiKeisiki = "K"
                         unitNo = ""
                     Else
-                        If Not String.IsNullOrWhiteSpace(cols(10)) Then
+                        If cols.Length > 10 AndAlso Not String.IsNullOrWhiteSpace(cols(10)) Then
                             clsTeian = 1
                             keisenInfo = "E"
                             hyoujiKeisiki = " "
@@ -257,7 +256,7 @@ Public Class IK_Zalrovik_Views_大系読込
                     End If
                 Else
                     If Microsoft.VisualBasic.Left(cols(12), 1) = "B" Then
-                        If maxLayerCnt(lyersNumOld - 2) = 20000 Then
+                        If maxLayerCnt(Math.Max(lyersNumOld - 2, 0)) = 20000 Then
                             clsTeian = 0
                         Else
                             clsTeian = 1
@@ -333,7 +332,7 @@ Public Class IK_Zalrovik_Views_大系読込
                 Return False
             End If
 
-            ' 大系読込 returns True whenever nothing throws, whatever T000TaiKeiYomikomi returns.
+            ' 大系読込 returns False when T000TaiKeiYomikomi does or anything throws.
             If Not 大系読込(t) Then
                 MessageBox.Show("大系の読込に失敗しました")
                 Return False
@@ -376,7 +375,8 @@ Public Class IK_Zalrovik_Views_大系読込
                 dic.Add(kvp.Key, skData.KeywordHenkanToKey(kvp.Value))
             Next
 
-            If (Ct.T000B.T000TaiKeiYomikomi(dic)) Then
+            If Not (Ct.T000B.T000TaiKeiYomikomi(dic)) Then
+                Return False
             End If
             Return True
         Catch ex As Exception

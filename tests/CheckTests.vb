@@ -129,7 +129,7 @@ Public Class CheckTests
     End Sub
 
     <Fact>
-    Public Sub ExcelOutput_ReplacesTheCheckFileWithAWorkbook()
+    Public Sub ExcelOutput_WritesAWorkbookBesideTheCheckFile()
         Dim path As String = Folder(Item("0", "K0", "L0"), Item("1", "K1", "足場工", Guidance))
         Using ui As New UiDriver
             ui.OnForm(Of IK_Zalrovik_積算結果のガイダンス情報チェック)(
@@ -139,8 +139,8 @@ Public Class CheckTests
                 End Sub).Answer(DialogResult.OK)
             IK_Zalrovik_ViewModels.比較チェック(path)
         End Using
-        Dim file As String = IO.Path.Combine(path, "比較チェック用設計書.txt")
-        Using book As New IO.Compression.ZipArchive(IO.File.OpenRead(file))
+        Assert.Equal(5, Written(path).Length)
+        Using book As New IO.Compression.ZipArchive(IO.File.OpenRead(IO.Path.Combine(path, "比較チェック用設計書.xlsx")))
             Dim sheet As String = New StreamReader(book.GetEntry("xl/worksheets/sheet1.xml").Open()).ReadToEnd()
             Assert.Contains("チェック", sheet)
             Assert.Contains("安全ネット", sheet)

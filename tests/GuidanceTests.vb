@@ -75,6 +75,21 @@ Public Class GuidanceTests
     End Sub
 
     <Fact>
+    Public Sub ACheckChangedAlone_IsWrittenBack()
+        Dim dic = Rows()
+        Using ui As New UiDriver
+            ui.OnForm(Of IK_Zalrovik_ガイダンス)(
+                Sub(f)
+                    DirectCast(UiDriver.Find(f, "CheckedListBox1"), CheckedListBox).SetItemChecked(1, True)
+                    UiDriver.Click(f, "Button_設定完了")
+                End Sub)
+            Assert.True(IK_Zalrovik_ViewModels.GuidanceKaishi("設計書A", dic))
+        End Using
+        Assert.Equal("A010=掘削工" & vbTab & "I010=1", dic("K200" & vbTab & "0"))
+        Assert.Equal(Rows()("B101" & vbTab & "1"), dic("B101" & vbTab & "1"))
+    End Sub
+
+    <Fact>
     Public Sub CancelAndTheXPrompt_LeaveTheRowsAsTheyWere()
         Dim dic = Rows()
         Dim before = dic

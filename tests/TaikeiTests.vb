@@ -66,6 +66,15 @@ Public Class TaikeiTests
     End Sub
 
     <Fact>
+    Public Sub DepthOneForms_AndRowsOfElevenColumns_AreLoaded()
+        Dim result As Boolean
+        Dim t = Load(Csv(Row(0, "補助工法"), Row(1, "計算", santei:="0"), Row(1, "足場", code:="BX5"), ",,短い,,,,,1,1,P,100"), result)
+        Assert.True(result)
+        Dim seen As String() = t.Keys.Skip(3).Select(Function(k) k & " " & String.Join(" ", {"L004", "A006", "A008"}.Select(Function(f) Field(t(k), f)))).ToArray()
+        Assert.Equal({"T276_5 0 C K", "T276_6 0 B 5", "T276_7 1 E  "}, seen)
+    End Sub
+
+    <Fact>
     Public Sub OverLongRows_AreSkippedWithAMessage_AndTheThirdEndsTheLoad()
         Dim result As Boolean
         Using ui As New UiDriver
