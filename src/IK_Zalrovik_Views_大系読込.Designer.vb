@@ -25,7 +25,7 @@ Partial Class IK_Zalrovik_Views_大系読込
         Me.Label3 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
-        Me.Button_フォルダ選択 = New System.Windows.Forms.Button()
+        Me.Button_ファイル選択 = New System.Windows.Forms.Button()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.TextBox3 = New System.Windows.Forms.TextBox()
@@ -62,15 +62,15 @@ Partial Class IK_Zalrovik_Views_大系読込
         Me.TextBox1.Size = New System.Drawing.Size(428, 19)
         Me.TextBox1.TabIndex = 11
         '
-        'Button_フォルダ選択
+        'Button_ファイル選択
         '
-        Me.Button_フォルダ選択.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.Button_フォルダ選択.Location = New System.Drawing.Point(450, 57)
-        Me.Button_フォルダ選択.Name = "Button_フォルダ選択"
-        Me.Button_フォルダ選択.Size = New System.Drawing.Size(100, 34)
-        Me.Button_フォルダ選択.TabIndex = 12
-        Me.Button_フォルダ選択.Text = "ファイル選択"
-        Me.Button_フォルダ選択.UseVisualStyleBackColor = True
+        Me.Button_ファイル選択.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button_ファイル選択.Location = New System.Drawing.Point(450, 57)
+        Me.Button_ファイル選択.Name = "Button_ファイル選択"
+        Me.Button_ファイル選択.Size = New System.Drawing.Size(100, 34)
+        Me.Button_ファイル選択.TabIndex = 12
+        Me.Button_ファイル選択.Text = "ファイル選択"
+        Me.Button_ファイル選択.UseVisualStyleBackColor = True
         '
         'Label4
         '
@@ -161,7 +161,7 @@ Partial Class IK_Zalrovik_Views_大系読込
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.TextBox3)
-        Me.Controls.Add(Me.Button_フォルダ選択)
+        Me.Controls.Add(Me.Button_ファイル選択)
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Label3)
@@ -177,7 +177,7 @@ Partial Class IK_Zalrovik_Views_大系読込
     Friend WithEvents Label3 As Label
     Friend WithEvents Label1 As Label
     Friend WithEvents TextBox1 As TextBox
-    Friend WithEvents Button_フォルダ選択 As Button
+    Friend WithEvents Button_ファイル選択 As Button
     Friend WithEvents Label4 As Label
     Friend WithEvents Label2 As Label
     Friend WithEvents TextBox3 As TextBox

@@ -13,7 +13,7 @@ Public Class IK_Zalrovik_Views_大系読込
     End Sub
 
 
-    Private Sub Button_フォルダ選択_Click(sender As Object, e As EventArgs) Handles Button_フォルダ選択.Click
+    Private Sub Button_ファイル選択_Click(sender As Object, e As EventArgs) Handles Button_ファイル選択.Click
         Dim strMode = ""
         Dim str指定読込Path = ""
         Dim str読込File = ""

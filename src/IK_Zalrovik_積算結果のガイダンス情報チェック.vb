@@ -28,7 +28,7 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
 
 #End Region
 
-    Private Sub IK_Zalrovik_積算結果と大系の比較チェック_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub IK_Zalrovik_積算結果のガイダンス情報チェック_Load(sender As Object, e As EventArgs) Handles Me.Load
 
 
         Try
@@ -102,7 +102,7 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
     ''' <summary>
     ''' Runs after Load has filled sheet 0. Every cell of a row marked "×" turns orange.
     ''' </summary>
-    Private Sub IK_Zalrovik_積算結果と大系の比較チェック_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub IK_Zalrovik_積算結果のガイダンス情報チェック_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         Try
             With FpSpread1.Sheets(0)
                 Dim max行 As Integer = .RowCount - 1
