@@ -66,7 +66,7 @@ Public Class IK_Zalrovik_ガイダンス
                     Else
 
                     End If
-                    str数量 = str数量 & CStr((frm.FpSpread1.Sheets(0).Cells(vRowcnt, 1).Value).ToString) & ","
+                    str数量 = str数量 & frm.FpSpread1.Sheets(0).Cells(vRowcnt, 1).Value.ToString & ","
                 Next
 
                 DataAll(intNumber) = strChange_A_Part(DataAll(intNumber), "数量", str数量.Trim(","c))
@@ -85,7 +85,7 @@ Public Class IK_Zalrovik_ガイダンス
                 For Each strData In Split(skData.PrmGet(DataAll(intNumber), "数量", vbTab).Trim, ",")
                     ' Any entry other than the text "0" counts, so "0,2.5,0" checks the item and
                     ' "0,0" clears it.
-                    If strData.ToLower <> "0" Then
+                    If strData <> "0" Then
                         intCheckCount = intCheckCount + 1
                     End If
                 Next

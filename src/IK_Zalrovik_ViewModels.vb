@@ -105,7 +105,7 @@ Public Module IK_Zalrovik_ViewModels
                     ' a_idx must equal the index of the item just added, which holds because the
                     ' list is only appended to.
                     a_idx += 1
-                    If skData.PrmGet(pair.Value.ToString, "I010", vbTab).Trim = "0" Then
+                    If skData.PrmGet(row設計書登録済みデータ, "I010", vbTab).Trim = "0" Then
                         frm補助工法リスト.CheckedListBox1.SetItemChecked(a_idx, False)
                     Else
                         frm補助工法リスト.CheckedListBox1.SetItemChecked(a_idx, True)
@@ -120,11 +120,11 @@ Public Module IK_Zalrovik_ViewModels
                         b_sub数量 &= ","
                         b_subリンク &= ","
                     End If
-                    b_subコード &= skData.PrmGet(pair.Value.ToString, "A010", vbTab).Trim
-                    b_sub名称 &= skData.PrmGet(pair.Value.ToString, "A012", vbTab).Trim
-                    b_sub単位 &= skData.PrmGet(pair.Value.ToString, "A013", vbTab).Trim
-                    b_sub数量 &= skData.PrmGet(pair.Value.ToString, "C010", vbTab).Trim
-                    b_subリンク &= skData.PrmGet(pair.Value.ToString, "I010", vbTab).Trim
+                    b_subコード &= skData.PrmGet(row設計書登録済みデータ, "A010", vbTab).Trim
+                    b_sub名称 &= skData.PrmGet(row設計書登録済みデータ, "A012", vbTab).Trim
+                    b_sub単位 &= skData.PrmGet(row設計書登録済みデータ, "A013", vbTab).Trim
+                    b_sub数量 &= skData.PrmGet(row設計書登録済みデータ, "C010", vbTab).Trim
+                    b_subリンク &= skData.PrmGet(row設計書登録済みデータ, "I010", vbTab).Trim
                 End If
             Next
             '最後のそれぞれに値の入っているAの情報を結合する
@@ -205,10 +205,9 @@ Public Module IK_Zalrovik_ViewModels
     ''' <returns></returns>
     Public Function 比較チェック(ByVal str大系テキストパス As String) As Boolean
         Try
-            Dim strPath As String = str大系テキストパス
             ' Path.Combine gets one concatenated string, so this is always IK_比較チェック.txt inside
             ' str大系テキストパス.
-            Dim file As String = System.IO.Path.Combine(strPath & "\IK_比較チェック.txt")
+            Dim file As String = System.IO.Path.Combine(str大系テキストパス & "\IK_比較チェック.txt")
             Dim flgExists As Boolean = System.IO.File.Exists(file)
             If flgExists = False Then
                 Call MessageBox.Show("設計書のテキスト変換に失敗しました。")
@@ -218,7 +217,6 @@ Public Module IK_Zalrovik_ViewModels
             Dim skImport2 As String = ""
             Call skFile.Textfile_Input(file, skImport2) 'ファイル読み込み
             'm_Dictionary情報を整える
-            Dim model As New IK_Zalrovik_Models
             Dim NewFolder As String = ""
             Dim H2Count As Integer = 0
             Dim CodeCount As Integer = 0
@@ -340,15 +338,15 @@ Public Module IK_Zalrovik_ViewModels
             Dim ar工法 As String() = Split(str設計書登録済みデータ, "[改行]")
             For Each s As String In ar工法
                 If Not String.IsNullOrWhiteSpace(s) Then
-                    b_code = skData.PrmGet(s.ToString, "A010", ";").Trim
+                    b_code = skData.PrmGet(s, "A010", ";").Trim
                     ' Trim removes slashes at both ends, but it runs only when the code ends with
                     ' one.
                     If Right(b_code, 1) = "/" Then
                         b_code = b_code.Trim("/"c)
                     End If
-                    b_name = skData.PrmGet(s.ToString, "A012", ";").Trim
-                    b_unit = skData.PrmGet(s.ToString, "A013", ";").Trim
-                    b_link = Val(skData.PrmGet(s.ToString, "C010", ";").Trim)
+                    b_name = skData.PrmGet(s, "A012", ";").Trim
+                    b_unit = skData.PrmGet(s, "A013", ";").Trim
+                    b_link = Val(skData.PrmGet(s, "C010", ";").Trim)
                     ' With no name, a (ガイダンス) row carries the code in column 7. Otherwise the
                     ' name, quantity and mark go in columns 8 to 10. Any nonzero C010, not only 1,
                     ' gets 〇.

@@ -73,10 +73,7 @@ Public Class IK_Zalrovik_Views_大系読込
 
             ' The path is read from TextBox1, so strPath is not consulted.
             Dim path As String = TextBox1.Text
-            Dim t As Dictionary(Of String, Object)
-
-            t = New Dictionary(Of String, Object)
-            Dim skFile As New SkClasses.Common.SkFile.SkFile
+            Dim t As New Dictionary(Of String, Object)
             Dim txt As String = ""
             skFile.Textfile_Input(path, txt)
 
@@ -104,12 +101,10 @@ Public Class IK_Zalrovik_Views_大系読込
             Dim workKey = ""
             Dim workValue = ""
 
-            t.Clear()
-
             ' Three fixed records come first, chained by L002 from 10000 to 10002. CSV rows start
             ' at key T276_4 because their key is lyersNum + 3.
-            t.Add("T276_" + 1.ToString, "L000=0" + vbTab + "L001=" + 10000.ToString + vbTab + "L002=" + 7.ToString +
-                  vbTab + "L003=" + 1.ToString + vbTab + "L004=" + 0.ToString + vbTab + "A006=A [タブ]" +
+            t.Add("T276_1", "L000=0" + vbTab + "L001=10000" + vbTab + "L002=7" +
+                  vbTab + "L003=1" + vbTab + "L004=0" + vbTab + "A006=A [タブ]" +
     "A007=0 [タブ]" + "A008= [タブ]" + "A010=" + hyoujiKeisiki + "[タブ]A014=" + unitNo +
     vbTab + "D000=" + CStr(torikomiBi) + vbTab + "D001=" + CStr(koushinBi) +
     vbTab + "M010=" + "サンプル社基準" + "[タブ]" + "M900=" + "名称=サンプル社基準" +
@@ -323,7 +318,7 @@ Public Class IK_Zalrovik_Views_大系読込
                     t.Add("T276_" + (lyersNum + 3).ToString, "L000=0[タブ]L001=" + nowLayerNo.ToString +
                   "[タブ]L002=" + lyersCntSave.ToString + "[タブ]L003=" + nowSeqNo.ToString + "[タブ]L004=" + clsTeian.ToString + "[タブ]A006=" + keisenInfo +
                   "[タブ]A007=" + CStr(groupNo) + "[タブ]A008=" + hyoujiKeisiki + "[タブ]A010=" + unitNo + "[タブ]A014=" + partCd +
-                  "[タブ]D000=" + CStr(torikomiBi) + "[タブ]D001=" + CStr(koushinBi) + "[タブ]M010=" + workKey.ToString + "[タブ]M900=" + workValue)
+                  "[タブ]D000=" + CStr(torikomiBi) + "[タブ]D001=" + CStr(koushinBi) + "[タブ]M010=" + workKey + "[タブ]M900=" + workValue)
                 End If
 
             Next

@@ -35,8 +35,8 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
             FpSpread1.Sheets.Count = 1
             With FpSpread1.Sheets(0)
                 .SheetName = "全体表示"
-                .RowCount = CInt(AutoSize)
-                .ColumnCount = CInt(AutoSize)
+                .RowCount = 0
+                .ColumnCount = 0
                 ' Path.Combine gets one string here, so the separator is added by hand.
                 Dim str結合テキストパス As String = Path.Combine(str大系テキストパス + "\比較チェック用設計書.txt")
                 ' Reads the file as tab-separated text with one row per line. No header rows are
@@ -88,12 +88,11 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
             Else
             End If
             FpSpread1.SaveExcel(str出力パス, CType(6, FarPoint.Excel.ExcelSaveFlags))
-                Using Excel As New Process()
-                    ' With only a file name, Start opens the file in the program associated with
-                    ' it.
-                    Excel.StartInfo.FileName = str出力パス
-                    Excel.Start()
-                End Using
+            Using Excel As New Process()
+                ' With only a file name, Start opens the file in the program associated with it.
+                Excel.StartInfo.FileName = str出力パス
+                Excel.Start()
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -132,9 +131,7 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
                     ' The filtered sheet is built once and reused, so later edits to sheet 0 do
                     ' not reach it.
                     If FpSpread1.Sheets.Count = 2 Then
-                        With FpSpread1.Sheets(1)
-                            FpSpread1.ActiveSheet = FpSpread1.Sheets(1)
-                        End With
+                        FpSpread1.ActiveSheet = FpSpread1.Sheets(1)
                     Else
                         FpSpread1.Sheets.Count = 2
                         With FpSpread1.Sheets(1)
@@ -230,17 +227,13 @@ Public Class IK_Zalrovik_積算結果のガイダンス情報チェック
     ''' </summary>
     Private Sub FpSpread1_ActiveSheetChanged(sender As Object, e As EventArgs) Handles FpSpread1.ActiveSheetChanged
 
-        With FpSpread1.Sheets(0)
+        If FpSpread1.ActiveSheet Is FpSpread1.Sheets(0) Then    ''全体が表示されている場合
+            Button_チェック項目のみ表示.Text = "チェック項目のみ表示"
+        ElseIf FpSpread1.Sheets.Count = 2 Then  ''チェック項目が表示されている場合
+            Button_チェック項目のみ表示.Text = "全体を表示"
+        Else
 
-            If FpSpread1.ActiveSheet Is FpSpread1.Sheets(0) Then    ''全体が表示されている場合
-                Button_チェック項目のみ表示.Text = "チェック項目のみ表示"
-            ElseIf FpSpread1.Sheets.Count = 2 Then  ''チェック項目が表示されている場合
-                Button_チェック項目のみ表示.Text = "全体を表示"
-            Else
-
-            End If
-
-        End With
+        End If
 
     End Sub
 
