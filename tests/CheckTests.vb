@@ -1,6 +1,6 @@
 Imports FarPoint.Win.Spread
 
-''' <summary>Job 3, 比較チェック: the check sheet is built, shown, filtered and exported.</summary>
+''' <summary>比較チェック: the check sheet is built, shown, filtered and exported.</summary>
 Public Class CheckTests
 
     Private Shared Function Item(ByVal level As String, ByVal code As String, ByVal name As String, Optional ByVal guidance As String = "") As String

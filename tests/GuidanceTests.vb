@@ -1,6 +1,6 @@
 Imports FarPoint.Win.Spread
 
-''' <summary>Job 2, ガイダンス: quantities typed into 補助工法 come back in the host's rows.</summary>
+''' <summary>ガイダンス: quantities typed into 補助工法 come back in the host's rows.</summary>
 Public Class GuidanceTests
 
     ''' <summary>The host's rows: A rows 足場工 (checked; B rows 10 and 0) and 掘削工 (unchecked; B rows 0, 0, 0).</summary>

@@ -1,4 +1,4 @@
-''' <summary>Job 1, 大系読込: a taikei CSV reaches the host, from a path or through the dialog.</summary>
+''' <summary>大系読込: a taikei CSV reaches the host, from a path or through the dialog.</summary>
 Public Class TaikeiTests
 
     ''' <summary>A CSV row: the name in the column of its depth, then 規格, 数量, 算定数量, part code, 単価, display code, 備考, ガイダンス.</summary>
